@@ -5,13 +5,14 @@ Imports Microsoft.Office.Tools.Ribbon
 ''' renaming a control there breaks these handlers.
 ''' </summary>
 Public Class Ribbon1
+    Friend EventHandler As ThisAddIn
 
     Private Sub Ribbon1_Load(ByVal sender As System.Object, ByVal e As RibbonUIEventArgs) Handles MyBase.Load
 
     End Sub
 
     Private Sub ButtonTimings_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonTimings.Click
-        ShowTimings()
+        EventHandler.ShowTimings()
     End Sub
 
     ''' <summary>
@@ -19,21 +20,21 @@ Public Class Ribbon1
     ''' makes it visible.
     ''' </summary>
     Private Sub ToggleButtonShowIcon_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ToggleButtonShowIcon.Click
-        ShowHideIcon()
+        EventHandler.ShowHideIcon()
     End Sub
     Private Sub ButtonCheckForUpdate_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonCheckForUpdate.Click
-        checkForUpdate()
+        EventHandler.checkForUpdate()
     End Sub
 
     Private Sub ButtonHelp_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonHelp.Click
-        Help()
+        EventHandler.Help()
     End Sub
 
     Private Sub ButtonWebsite_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonWebsite.Click
-        Website()
+        EventHandler.Website()
     End Sub
 
     Private Sub ButtonAbout_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonAbout.Click
-        About()
+        EventHandler.About()
     End Sub
 End Class

@@ -6,7 +6,7 @@ Imports System.Timers
 ''' This class plans slide visibility during a show, restores the original flags when the show ends,
 ''' and handles the ribbon commands.
 ''' </summary>
-Public NotInheritable Class ThisAddIn
+Partial Public NotInheritable Class ThisAddIn
     Private WithEvents tmrRun As New System.Timers.Timer(1000)
     Private LastMinute As Integer
     Private separator As String = vbLf

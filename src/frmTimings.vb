@@ -173,7 +173,7 @@ Public Class frmTimings
 		Me.DialogResult = DialogResult.OK
 	End Sub
 
-	Private Sub dtTimeFrom_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub dtTimeFrom_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles dtTimeFrom.TextChanged
 		On Error Resume Next
 		Dim tmpTimeStart As Date = dtTimeFrom.Text
 		chkStartExactly.Text = Replace("Start exactly at xxxx otherwise skip slide", "xxxx", tmpTimeStart.ToString("t"))

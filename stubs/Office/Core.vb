@@ -1,0 +1,17 @@
+' Stand-in for the Office core enums (Microsoft.Office.Core) that the add-in and the host stand-in use.
+Namespace Microsoft.Office.Core
+
+    Public Enum MsoTriState
+        msoTrue = -1
+        msoFalse = 0
+        msoCTrue = 1
+        msoTriStateMixed = -2
+        msoTriStateToggle = -3
+    End Enum
+
+    Public Enum RibbonControlSize
+        RibbonControlSizeRegular = 0
+        RibbonControlSizeLarge = 1
+    End Enum
+
+End Namespace
