@@ -3,9 +3,9 @@
 Imports Microsoft.Office.Interop.PowerPoint
 Imports Microsoft.Office.Tools.Ribbon
 
-Module Program
-    Private App As Application
-    Private Ribbon As RibbonBase
+Public Module Program
+    Public App As Application
+    Public Ribbon As RibbonBase
 
     ''' <summary>Hands the add-in the host's Application, as the add-in runtime does.</summary>
     Public Class HostServices
@@ -23,7 +23,7 @@ Module Program
 
     ''' <summary>Registers the add-in as its installer would, then creates the host and loads the add-in into it.</summary>
     Public Function StartHost(ByVal version As String) As GARVETIX.ThisAddIn
-        Dim folder = IO.Path.GetDirectoryName(GetType(GARVETIX.ThisAddIn).Assembly.Location)
+        Dim folder = AppDomain.CurrentDomain.BaseDirectory
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Office\PowerPoint\Addins\PresentationPoint.PlanPoint", "Manifest", folder)
         App = New Application(version)
         Dim factory As New Microsoft.Office.Tools.Factory
@@ -53,7 +53,6 @@ Module Program
     End Sub
 
     Private Sub Run(ByVal words() As String)
-        Dim open = App.SlideShowWindows.Count > 0 OrElse HasPresentation()
         Select Case words(0)
             Case "new", "open"
                 Dim count As Integer
@@ -65,7 +64,7 @@ Module Program
                     App.OpenPresentation(New Presentation(count, "Opened" & count & ".pptx"))
                 End If
             Case "close", "select", "show", "next", "end", "list"
-                If Not open Then
+                If Not HasPresentation() Then
                     Console.WriteLine("No presentation is open.")
                     Return
                 End If
@@ -104,7 +103,7 @@ Module Program
         End Try
     End Function
 
-    Private Function Controls() As IEnumerable(Of RibbonControl)
+    Public Function Controls() As IEnumerable(Of RibbonControl)
         Return Ribbon.Tabs.SelectMany(Function(t) t.Groups).SelectMany(Function(g) g.Items)
     End Function
 

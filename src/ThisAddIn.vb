@@ -572,6 +572,8 @@ Partial Public NotInheritable Class ThisAddIn
         Dim sSettings As String
         Dim ActiveRun As Boolean = True
         Dim applyNextSlide As Boolean
+        ' A show that has ended, by the user or by this add-in, is not planned any more.
+        If Globals.ThisAddIn.Application.SlideShowWindows.Count = 0 Then Exit Sub
         Try
             Do While ActiveRun
                 Try

@@ -48,7 +48,7 @@ Namespace PresentationPoint.Library
         End Sub
     End Class
 
-    ''' <summary>Each page's address is composed from CompanyURL and opened in the default browser.</summary>
+    ''' <summary>Each page's address is composed from CompanyURL and opened in the desktop's default browser (xdg-open).</summary>
     Public Class Website
         Public Property CompanyURL As String = "http://www.examplesoft.example/"
 
@@ -65,7 +65,7 @@ Namespace PresentationPoint.Library
         End Sub
 
         Private Shared Sub Open(ByVal address As String)
-            Process.Start(address)
+            Process.Start("xdg-open", address)
         End Sub
     End Class
 
