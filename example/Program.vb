@@ -35,7 +35,14 @@ Public Module Program
     End Function
 
     Sub Main(ByVal args() As String)
-        Dim addIn = StartHost(If(args.Length > 0, args(0), "16.0"))
+        ' As in its host, the add-in runs in an application domain of its own, with no entry assembly.
+        Dim domain = AppDomain.CreateDomain("GARVETIX", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        domain.SetData("version", If(args.Length > 0, args(0), "16.0"))
+        domain.DoCallBack(AddressOf RunHost)
+    End Sub
+
+    Private Sub RunHost()
+        Dim addIn = StartHost(CStr(AppDomain.CurrentDomain.GetData("version")))
         Console.WriteLine("Host " & App.Version & " started with the add-in. Commands: new N, open N, close, select I J ..., click NAME, show, next, end, list, quit")
         Do
             Dim line = Console.ReadLine()
