@@ -127,7 +127,7 @@ Public Class clsPlanPoint
             Try
                 ThisTagCollection = Presentation.Slides.Item(SlideIndex).Tags
                 With ThisTagCollection
-                    For i = 1 To .Count
+                    For i = .Count To 1 Step -1
                         If Left$(.Name(i), Len(ccLongProductName)) = UCase$(ccLongProductName) Then
                             .Delete(.Name(i))
                         End If

@@ -80,6 +80,7 @@ Public Class PlanPointTests
         Assert.Null(PlanPoint.SlideSettings(pres, 2))
         pres.Slides(2).Tags.Add("Other", "kept")
         PlanPoint.SetTag(pres, 2, Visible)
+        pres.Slides(2).Tags.Add("After", "kept too")
         Assert.True(PlanPoint.PlanPointEnabled(pres))
         Assert.True(PlanPoint.PlanPointEnabled(pres, 2))
         Assert.False(PlanPoint.PlanPointEnabled(pres, 3))
@@ -92,7 +93,7 @@ Public Class PlanPointTests
 
         PlanPoint.RemoveTags(pres, 2)
         Assert.Null(PlanPoint.SlideSettings(pres, 2))
-        Assert.Equal("kept", pres.Slides(2).Tags.Value(1))
+        Assert.Equal({"kept", "kept too"}, {pres.Slides(2).Tags.Value(1), pres.Slides(2).Tags.Value(2)})
         Assert.False(PlanPoint.PlanPointEnabled(pres))
     End Sub
 End Class
