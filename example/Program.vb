@@ -70,7 +70,9 @@ Public Module Program
                 Else
                     App.OpenPresentation(New Presentation(count, "Opened" & count & ".pptx"))
                 End If
-            Case "close", "select", "show", "next", "end", "list"
+            Case "list"
+                List()
+            Case "close", "select", "show", "next", "end"
                 If Not HasPresentation() Then
                     Console.WriteLine("No presentation is open.")
                     Return
@@ -80,7 +82,6 @@ Public Module Program
                     Case "close" : App.ClosePresentation()
                     Case "select" : App.SelectSlides(words.Skip(1).Select(Function(w) CInt(w)).ToArray())
                     Case "show" : App.RunSlideShow()
-                    Case "list" : List()
                     Case Else
                         If show Is Nothing Then
                             Console.WriteLine("No slide show is running.")
@@ -115,15 +116,22 @@ Public Module Program
     End Function
 
     Private Sub List()
-        Dim pres = App.ActivePresentation
-        For Each s As Slide In pres.Slides
-            Console.WriteLine("slide " & s.SlideIndex & " hidden=" & (s.SlideShowTransition.Hidden = Microsoft.Office.Core.MsoTriState.msoTrue) & TagsText(s.Tags))
-            For Each sh As Shape In s.Shapes
-                Console.WriteLine("  shape visible=" & (sh.Visible = Microsoft.Office.Core.MsoTriState.msoTrue) & TagsText(sh.Tags))
+        If HasPresentation() Then
+            Dim pres = App.ActivePresentation
+            For Each s As Slide In pres.Slides
+                Console.WriteLine("slide " & s.SlideIndex & " hidden=" & (s.SlideShowTransition.Hidden = Microsoft.Office.Core.MsoTriState.msoTrue) & TagsText(s.Tags))
+                For Each sh As Shape In s.Shapes
+                    Console.WriteLine("  shape visible=" & (sh.Visible = Microsoft.Office.Core.MsoTriState.msoTrue) & TagsText(sh.Tags))
+                Next
             Next
+            Console.WriteLine("saved=" & (pres.Saved = Microsoft.Office.Core.MsoTriState.msoTrue))
+            If pres.SlideShowWindow IsNot Nothing Then Console.WriteLine("show at slide " & pres.SlideShowWindow.View.CurrentShowPosition)
+        Else
+            Console.WriteLine("No presentation is open.")
+        End If
+        For Each t In Ribbon.Tabs
+            Console.WriteLine("tab " & t.Label)
         Next
-        Console.WriteLine("saved=" & (pres.Saved = Microsoft.Office.Core.MsoTriState.msoTrue))
-        If pres.SlideShowWindow IsNot Nothing Then Console.WriteLine("show at slide " & pres.SlideShowWindow.View.CurrentShowPosition)
         For Each c In Controls()
             Console.WriteLine(c.Name & " enabled=" & c.Enabled & " visible=" & c.Visible & If(TypeOf c Is RibbonToggleButton, " checked=" & CType(c, RibbonToggleButton).Checked, ""))
         Next
