@@ -4,13 +4,9 @@ Namespace Microsoft.Office.Core
     Public Enum MsoTriState
         msoTrue = -1
         msoFalse = 0
-        msoCTrue = 1
-        msoTriStateMixed = -2
-        msoTriStateToggle = -3
     End Enum
 
     Public Enum RibbonControlSize
-        RibbonControlSizeRegular = 0
         RibbonControlSizeLarge = 1
     End Enum
 

@@ -10,8 +10,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
     Public Enum PpSelectionType
         ppSelectionNone = 0
         ppSelectionSlides = 1
-        ppSelectionShapes = 2
-        ppSelectionText = 3
     End Enum
 
     ''' <summary>The host's collections count from 1.</summary>
