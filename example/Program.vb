@@ -23,8 +23,8 @@ Public Module Program
 
     ''' <summary>Registers the add-in as its installer would, then creates the host and loads the add-in into it.</summary>
     Public Function StartHost(ByVal version As String) As GARVETIX.ThisAddIn
-        Dim folder = AppDomain.CurrentDomain.BaseDirectory
-        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Office\PowerPoint\Addins\PresentationPoint.PlanPoint", "Manifest", folder)
+        Dim manifest = New Uri(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GARVETIX.vsto")).AbsoluteUri & "|vstolocal"
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Office\PowerPoint\Addins\PresentationPoint.PlanPoint", "Manifest", manifest)
         App = New Application(version)
         Dim factory As New Microsoft.Office.Tools.Factory
         Dim addIn As New GARVETIX.ThisAddIn(factory, New HostServices(App))

@@ -67,24 +67,25 @@ Partial Public NotInheritable Class ThisAddIn
     'Timings
     Public Sub ShowTimings()
         Try
-            Dim frm As New frmTimings
-            Dim slideIndex As Double
+            Using frm As New frmTimings
+                Dim slideIndex As Double
 
-            ' The dialog opens with the settings of the first selected slide only. On OK, the same
-            ' TimingProperties are written to every slide in AffectedSlides(1) through its upper
-            ' bound.
-            frm.TimingProperties = PPLibPlanPoint.SlideSettings(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(1))
+                ' The dialog opens with the settings of the first selected slide only. On OK, the same
+                ' TimingProperties are written to every slide in AffectedSlides(1) through its upper
+                ' bound.
+                frm.TimingProperties = PPLibPlanPoint.SlideSettings(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(1))
 
-            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                For slideIndex = 1 To UBound(AffectedSlides)
-                    ' Each slide's tags are removed first and then set, so all selected slides end
-                    ' up with identical settings.
-                    PPLibPlanPoint.RemoveTags(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(slideIndex))
-                    PPLibPlanPoint.SetTag(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(slideIndex), frm.TimingProperties)
-                Next
-            End If
+                If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    For slideIndex = 1 To UBound(AffectedSlides)
+                        ' Each slide's tags are removed first and then set, so all selected slides end
+                        ' up with identical settings.
+                        PPLibPlanPoint.RemoveTags(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(slideIndex))
+                        PPLibPlanPoint.SetTag(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(slideIndex), frm.TimingProperties)
+                    Next
+                End If
 
-            frm.Close()
+                frm.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "PlanPoint")
         End Try
@@ -129,7 +130,8 @@ Partial Public NotInheritable Class ThisAddIn
             icon = My.Computer.Registry.GetValue(s, "Manifest", Nothing)
 
             If Not icon Is Nothing Then
-                icon = System.IO.Path.Combine(icon, "PlanPoint.bmp")
+                ' The value names the manifest file; the bitmap sits in its folder.
+                icon = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(New Uri(icon.Split("|")(0)).LocalPath), "PlanPoint.bmp")
 
                 ' Without the bitmap on disk, the method leaves every slide untouched.
                 If Not System.IO.File.Exists(icon) Then Exit Sub
@@ -418,9 +420,9 @@ Partial Public NotInheritable Class ThisAddIn
         Next
 
         If PPLibPlanPoint.PlanPointEnabled(Globals.ThisAddIn.Application.ActivePresentation) Then
-            ' Records whether the presentation was saved before the schedule toggles Hidden flags,
-            ' so the dirty flag can be cleared again at the end.
-            bSavedState = CBool(Wn.Presentation.Saved)
+            ' Records whether the presentation was saved before the icons were hidden and the
+            ' schedule toggles Hidden flags, so the dirty flag can be cleared again at the end.
+            bSavedState = CBool(RunTimeSaveState)
             ' Subtracting 5 guarantees that the first timer tick sees a different minute and runs
             ' the schedule. At 12:03, for example, LastMinute becomes -2, which no Minute value (0
             ' to 59) can equal.
@@ -533,14 +535,14 @@ ErrorHandler:
                 s.SlideShowTransition.Hidden = SlidesHidden(s.SlideIndex)
             Next
 
+            If Globals.Ribbons.Ribbon1.ToggleButtonShowIcon.Checked Then
+                ShowPPLogo()
+            End If
+
             ' Saved is reset only if the presentation was saved at the start. A presentation that
             ' was already modified stays modified.
             If bSavedState Then
                 Pres.Saved = MsoTriState.msoTrue
-            End If
-
-            If Globals.Ribbons.Ribbon1.ToggleButtonShowIcon.Checked Then
-                ShowPPLogo()
             End If
         End If
     End Sub
@@ -594,6 +596,8 @@ ErrorHandler:
     Private Sub tmrRun_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrRun.Elapsed
         Dim MustNext As Boolean
 
+        ' A show that has ended, by the user or by this add-in, is not planned any more.
+        If Globals.ThisAddIn.Application.SlideShowWindows.Count = 0 Then Exit Sub
         On Error GoTo ErrorHandler
 
         ' The timer is stopped before the work begins; ResetTimer sets the real interval
@@ -621,6 +625,8 @@ ErrorHandler:
             PPLibPlanPoint.NewVisible = False
 
             For Each sl In Globals.ThisAddIn.Application.ActivePresentation.Slides
+                ' A show that ends during the pass keeps the flags that SlideShowEnd put back.
+                If Globals.ThisAddIn.Application.SlideShowWindows.Count = 0 Then Exit Sub
                 sth = sl.SlideShowTransition.Hidden
 
                 t = PPLibPlanPoint.SlideSettings(Globals.ThisAddIn.Application.ActivePresentation, sl.SlideIndex)

@@ -73,18 +73,19 @@ Partial Public NotInheritable Class ThisAddIn
 
     Public Sub ShowTimings()
         Try
-            Dim datTimingForm As New frmTimings
-            ' The dialog is filled from the first selected slide. On OK, every selected slide has
-            ' its old tags removed and the dialog's settings written, so all of them end up with
-            ' the same settings.
-            datTimingForm.TimingProperties = PPLibPlanPoint.SlideSettings(Globals.ThisAddIn.Application.ActivePresentation, CInt(AffectedSlides(1)))
-            If datTimingForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                For i As Double = 1 To UBound(AffectedSlides)
-                    PPLibPlanPoint.RemoveTags(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(i))
-                    PPLibPlanPoint.SetTag(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(i), datTimingForm.TimingProperties)
-                Next
-            End If
-            datTimingForm.Close()
+            Using datTimingForm As New frmTimings
+                ' The dialog is filled from the first selected slide. On OK, every selected slide has
+                ' its old tags removed and the dialog's settings written, so all of them end up with
+                ' the same settings.
+                datTimingForm.TimingProperties = PPLibPlanPoint.SlideSettings(Globals.ThisAddIn.Application.ActivePresentation, CInt(AffectedSlides(1)))
+                If datTimingForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    For i As Double = 1 To UBound(AffectedSlides)
+                        PPLibPlanPoint.RemoveTags(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(i))
+                        PPLibPlanPoint.SetTag(Globals.ThisAddIn.Application.ActivePresentation, AffectedSlides(i), datTimingForm.TimingProperties)
+                    Next
+                End If
+                datTimingForm.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "PlanPoint")
         End Try
@@ -122,7 +123,9 @@ Partial Public NotInheritable Class ThisAddIn
             v = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Office\" + "PowerPoint\Addins\PresentationPoint.PlanPoint", "Manifest", Nothing)
 
             If v IsNot Nothing Then
-                logo = IO.Path.Combine(v, "PlanPoint.bmp")
+                ' The value names the manifest file, "file:///.../GARVETIX.vsto|vstolocal"; the
+                ' bitmap sits in its folder.
+                logo = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(v.Split("|")(0)).LocalPath), "PlanPoint.bmp")
                 If IO.File.Exists(logo) Then
                     ' Slides are kept in step with their schedule state: enabled slides get an
                     ' icon and all others lose it.
@@ -391,10 +394,10 @@ Partial Public NotInheritable Class ThisAddIn
         Next
 
         If PPLibPlanPoint.PlanPointEnabled(Globals.ThisAddIn.Application.ActivePresentation) Then
-            ' The Saved flag is captured before FirstRun changes any Hidden flags, so SlideShowEnd
-            ' can mark the presentation saved again. That keeps scheduling from leaving the file
-            ' looking edited.
-            bSavedState = (CInt(Wn.Presentation.Saved) <> MsoTriState.msoFalse)
+            ' The Saved flag was captured before the icons were hidden and before FirstRun changes
+            ' any Hidden flags, so SlideShowEnd can mark the presentation saved again. That keeps
+            ' scheduling from leaving the file looking edited.
+            bSavedState = (CInt(RunTimeSaveState) <> MsoTriState.msoFalse)
             ' Subtracting 5 guarantees the first tick sees a different minute and runs a full
             ' pass. At minute 12 this stores 7; at minute 2 it stores -3, which never matches a
             ' real minute.
@@ -518,12 +521,12 @@ Partial Public NotInheritable Class ThisAddIn
                 OneSlide.SlideShowTransition.Hidden = SlidesHidden(OneSlide.SlideIndex)
             Next
 
-            If bSavedState Then
-                Pres.Saved = MsoTriState.msoTrue
-            End If
-
             If Globals.Ribbons.Ribbon1.ToggleButtonShowIcon.Checked Then
                 Call ShowPPLogo()
+            End If
+
+            If bSavedState Then
+                Pres.Saved = MsoTriState.msoTrue
             End If
         End If
     End Sub
@@ -592,6 +595,8 @@ Partial Public NotInheritable Class ThisAddIn
                         PPLibPlanPoint.OneVisible = False
                         PPLibPlanPoint.NewVisible = False
                         For Each sl As PowerPoint.Slide In Globals.ThisAddIn.Application.ActivePresentation.Slides
+                            ' A show that ends during the pass keeps the flags that SlideShowEnd put back.
+                            If Globals.ThisAddIn.Application.SlideShowWindows.Count = 0 Then Exit Sub
                             ' Converting an MsoTriState to Boolean maps msoTrue (-1) to True and
                             ' msoFalse (0) to False. The state is read before and after
                             ' ProcessSlide so a change can be seen.

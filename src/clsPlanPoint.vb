@@ -320,15 +320,15 @@ Public Class clsPlanPoint
                 If HiddenAfterMidnight Then
                     If UseTimeSettings Then
                         ' The match is to the second on the long-time string, so the slide is
-                        ' spared only if this runs during that exact second. Otherwise a slide
-                        ' that is not already hidden is hidden.
+                        ' spared only if this runs during that exact second. Otherwise the slide
+                        ' is hidden, or stays hidden if it already is.
                         If Now.ToString("T") = StartTime.ToString("T") Then
                             'Go Ahead!
                         Else
                             If Presentation.Slides.Item(SlideIndex).SlideShowTransition.Hidden <> Microsoft.Office.Core.MsoTriState.msoTrue Then
                                 If WithAdvancedLogging Then pplib.Logging.LogMessageToFile("Advanced logging: F ")
-                                VisibilityOfExtendedSettings = False
                             End If
+                            VisibilityOfExtendedSettings = False
                         End If
                     Else
                         Dim M As Date = CDate("#12:00:00 AM#")
@@ -337,8 +337,8 @@ Public Class clsPlanPoint
                         Else
                             If Presentation.Slides.Item(SlideIndex).SlideShowTransition.Hidden <> Microsoft.Office.Core.MsoTriState.msoTrue Then
                                 If WithAdvancedLogging Then pplib.Logging.LogMessageToFile("Advanced logging: F ")
-                                VisibilityOfExtendedSettings = False
                             End If
+                            VisibilityOfExtendedSettings = False
                         End If
                     End If
                 End If

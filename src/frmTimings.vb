@@ -126,8 +126,9 @@ Public Class frmTimings
 				chkHighestPriority.CheckState = CShort(aryTimingProperties(15))
 				chkStartExactly.CheckState = CShort(aryTimingProperties(16))
 				chkEnabled.CheckState = CheckState.Checked
-				tmpTimeStart = dtTimeFrom.Text
-				' The label shows the start time in the current culture's short time pattern.
+				If optTimeOnlyBetween.Checked Then tmpTimeStart = dtTimeFrom.Text
+				' The label shows the start time, midnight with "All day", in the current culture's
+				' short time pattern.
 				chkStartExactly.Text = Replace("Start exactly at xxxx otherwise skip slide", "xxxx", tmpTimeStart.ToString("t"))
 			End If
 			SetControls()

@@ -91,6 +91,15 @@ Public Class AddInTests
         Assert.Contains("no slides visible", message.Single())
         Threading.Thread.Sleep(1500)
         Assert.Equal("vv", Hidden(pres))
+
+        ' A tick that hides the last visible slide ends the show too; neither the rest of that pass
+        ' nor the next minute plans the slides any more.
+        pres.Slides(1).Tags.Add("PlanPoint", Visible)
+        App.RunSlideShow()
+        pres.Slides(1).Tags.Add("PlanPoint", Past)
+        Assert.True(Wait(Function() App.SlideShowWindows.Count = 0))
+        Threading.Thread.Sleep(62000 - Now.Second * 1000)
+        Assert.Equal("vv", Hidden(pres))
     End Sub
 
     <Fact>

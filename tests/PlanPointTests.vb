@@ -41,9 +41,11 @@ Public Class PlanPointTests
     End Sub
 
     <Fact>
-    Public Sub StartExactlyHidesAShownSlideOutsideItsStartSecond()
+    Public Sub StartExactlyKeepsTheSlideHiddenOutsideItsStartSecond()
         If Now.ToString("T") = CDate("00:00").ToString("T") Then Threading.Thread.Sleep(1100)
         Assert.False(Shown(Schedule(-1, 1, exactly:=True)))
+        Assert.False(Shown(Schedule(-1, 1, exactly:=True), hidden:=True))
+        Assert.False(Shown(Schedule(-1, 1, "00:00", "23:59", exactly:=True), hidden:=True))
     End Sub
 
     <Fact>
