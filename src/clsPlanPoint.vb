@@ -62,13 +62,11 @@ Public Class clsPlanPoint
         Dim i As Short
 
         Dim ThisSlide As PowerPoint.Slide
-        Dim ThisShape As Object
 
         Dim Ready As Boolean = False
         Do Until Ready
             Try
                 ThisSlide = Presentation.Slides.Item(SlideIndex)
-                ThisShape = Presentation.Slides.Item(SlideIndex)
                 With ThisSlide
                     For i = 1 To .Tags.Count
                         If Left$(.Tags.Name(i), Len(ccLongProductName)) = UCase$(ccLongProductName) Then
@@ -189,9 +187,9 @@ Public Class clsPlanPoint
         End If
         ' Field order is 0 start date, 1 end date, 2 use date, 3 use time, 4 start time, 5 end
         ' time, 6 every day, 7 use weekdays, 8 to 14 Monday to Sunday, 15 high priority and 16
-        ' hidden after midnight.
+        ' start exactly.
         Dim ArrayOfSettings() As String = Split(Settings, separator)
-        Dim StartDateStartSettings As Date
+        Dim StartDate As Date
         Dim EndDate As Date
         Dim UseDate As Boolean
         Dim UseTimeSettings As Boolean
@@ -207,26 +205,26 @@ Public Class clsPlanPoint
         Dim Saturday As Boolean
         Dim UseDayOfWeek As Boolean
         Dim EveryDay As Boolean
-        Dim HiddenAfterMidnight As Boolean
+        Dim StartExactly As Boolean
 
         If Len(Settings) > 0 Then
             ' An all-digit first field is read as eight digits: month, day, then a four-digit
             ' year. The second field is taken to use the same layout, and other text is parsed by
             ' CDate in the current culture.
             If IsNumeric(ArrayOfSettings(0)) Then
-                Dim tmp As Integer
-                tmp = ArrayOfSettings(0).Substring(0, 2)
-                Dim tmp2 As Integer
-                tmp2 = ArrayOfSettings(0).Substring(2, 2)
-                Dim tmp3 As Integer
-                tmp3 = ArrayOfSettings(0).Substring(4, 4)
-                StartDateStartSettings = New Date(tmp3, tmp, tmp2)
-                tmp = ArrayOfSettings(1).Substring(0, 2)
-                tmp2 = ArrayOfSettings(1).Substring(2, 2)
-                tmp3 = ArrayOfSettings(1).Substring(4, 4)
-                EndDate = New Date(tmp3, tmp, tmp2)
+                Dim tmpMonth As Integer
+                tmpMonth = ArrayOfSettings(0).Substring(0, 2)
+                Dim tmpDay As Integer
+                tmpDay = ArrayOfSettings(0).Substring(2, 2)
+                Dim tmpYear As Integer
+                tmpYear = ArrayOfSettings(0).Substring(4, 4)
+                StartDate = New Date(tmpYear, tmpMonth, tmpDay)
+                tmpMonth = ArrayOfSettings(1).Substring(0, 2)
+                tmpDay = ArrayOfSettings(1).Substring(2, 2)
+                tmpYear = ArrayOfSettings(1).Substring(4, 4)
+                EndDate = New Date(tmpYear, tmpMonth, tmpDay)
             Else
-                StartDateStartSettings = CDate(ArrayOfSettings(0))
+                StartDate = CDate(ArrayOfSettings(0))
                 EndDate = CDate(ArrayOfSettings(1))
             End If
 
@@ -244,7 +242,7 @@ Public Class clsPlanPoint
             Saturday = CBool(ArrayOfSettings(13))
             Sunday = CBool(ArrayOfSettings(14))
             HighPriority = CBool(ArrayOfSettings(15))
-            HiddenAfterMidnight = CBool(ArrayOfSettings(16))
+            StartExactly = CBool(ArrayOfSettings(16))
         Else
             ' A slide with no settings counts as visible, and its hidden state is left as it is.
             OneVisible = True
@@ -255,7 +253,7 @@ Public Class clsPlanPoint
         If Len(Settings) > 0 Then
             ' Adding 86399 seconds moves the end to 23:59:59 of the end date, so the whole last
             ' day counts; the start date is compared from its midnight.
-            If (Now >= StartDateStartSettings And Now <= DateAdd(DateInterval.Second, 86399, EndDate)) Then
+            If (Now >= StartDate And Now <= DateAdd(DateInterval.Second, 86399, EndDate)) Then
                 VisibilityOfExtendedSettings = True
                 If WithAdvancedLogging Then pplib.Logging.LogMessageToFile("Advanced logging: A ")
             End If
@@ -317,7 +315,7 @@ Public Class clsPlanPoint
 
 
             If VisibilityOfExtendedSettings = True Then
-                If HiddenAfterMidnight Then
+                If StartExactly Then
                     If UseTimeSettings Then
                         ' The match is to the second on the long-time string, so the slide is
                         ' spared only if this runs during that exact second. Otherwise the slide
@@ -331,8 +329,8 @@ Public Class clsPlanPoint
                             VisibilityOfExtendedSettings = False
                         End If
                     Else
-                        Dim M As Date = CDate("#12:00:00 AM#")
-                        If Now.ToString("T") = M.ToString("T") Then
+                        Dim Midnight As Date = #12:00:00 AM#
+                        If Now.ToString("T") = Midnight.ToString("T") Then
                             'Go Ahead!
                         Else
                             If Presentation.Slides.Item(SlideIndex).SlideShowTransition.Hidden <> Microsoft.Office.Core.MsoTriState.msoTrue Then
