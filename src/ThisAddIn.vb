@@ -20,7 +20,6 @@ Partial Public NotInheritable Class ThisAddIn
         PowerPoint20002003
     End Enum
     Private _PowerPointVersion As PowerPointVersion
-    Private NotFirstTime As Boolean
     Private Sub ThisAddIn_Startup() Handles Me.Startup
         Try
             With Globals.Ribbons.Ribbon1
@@ -37,9 +36,9 @@ Partial Public NotInheritable Class ThisAddIn
             PPLib.Logging.LogDeleteThreshold = 15
             PPLib.Version = My.Application.Info.Version.ToString
             PPLibPlanPoint = New clsPlanPoint(PPLib)
-            Dim subversion As System.Version
-            subversion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
-            Dim sVersionNumber As String = subversion.Major.ToString + "." + subversion.Minor.ToString + "." + subversion.Build.ToString + "." + subversion.Revision.ToString
+            Dim assemblyVersion As System.Version
+            assemblyVersion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
+            Dim sVersionNumber As String = assemblyVersion.Major.ToString + "." + assemblyVersion.Minor.ToString + "." + assemblyVersion.Build.ToString + "." + assemblyVersion.Revision.ToString
 
             PPLib.Logging.LogMessageToFile("Starting " + Reflection.Assembly.GetExecutingAssembly.GetName.ToString + " " + sVersionNumber)
             PPLib.Logging.LogMessageToFile("PowerPoint version " + Globals.ThisAddIn.Application.Version.ToString)
@@ -275,10 +274,10 @@ Partial Public NotInheritable Class ThisAddIn
 
     Public Sub checkForUpdate()
         On Error Resume Next
-        Dim subversion As System.Version
+        Dim assemblyVersion As System.Version
 
-        subversion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
-        Dim sVersionNumber As String = subversion.Major.ToString + "." + subversion.Minor.ToString + "." + subversion.Build.ToString + "." + subversion.Revision.ToString
+        assemblyVersion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
+        Dim sVersionNumber As String = assemblyVersion.Major.ToString + "." + assemblyVersion.Minor.ToString + "." + assemblyVersion.Build.ToString + "." + assemblyVersion.Revision.ToString
         PPLib.Website.CheckForUpdatesURL("GARVETIX", "EN", sVersionNumber)
     End Sub
 
@@ -304,10 +303,10 @@ Partial Public NotInheritable Class ThisAddIn
 
     Public Sub Help()
         On Error Resume Next
-        Dim subversion As System.Version
+        Dim assemblyVersion As System.Version
 
-        subversion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
-        Dim sVersionNumber As String = subversion.Major.ToString + "." + subversion.Minor.ToString + "." + subversion.Build.ToString + "." + subversion.Revision.ToString
+        assemblyVersion = Reflection.Assembly.GetExecutingAssembly.GetName.Version()
+        Dim sVersionNumber As String = assemblyVersion.Major.ToString + "." + assemblyVersion.Minor.ToString + "." + assemblyVersion.Build.ToString + "." + assemblyVersion.Revision.ToString
         PPLib.Website.OpenSupportPage("GARVETIX", "EN", sVersionNumber)
     End Sub
 
@@ -397,12 +396,11 @@ Partial Public NotInheritable Class ThisAddIn
             ' The Saved flag was captured before the icons were hidden and before FirstRun changes
             ' any Hidden flags, so SlideShowEnd can mark the presentation saved again. That keeps
             ' scheduling from leaving the file looking edited.
-            bSavedState = (CInt(RunTimeSaveState) <> MsoTriState.msoFalse)
+            bSavedState = (RunTimeSaveState <> MsoTriState.msoFalse)
             ' Subtracting 5 guarantees the first tick sees a different minute and runs a full
             ' pass. At minute 12 this stores 7; at minute 2 it stores -3, which never matches a
             ' real minute.
             LastMinute = Now.Minute - 5
-            NotFirstTime = False
             ' The array is indexed by SlideIndex, which starts at 1, so element 0 stays unused. It
             ' must be filled before FirstRun changes visibility, because SlideShowEnd copies these
             ' values back onto the slides.
@@ -436,8 +434,6 @@ Partial Public NotInheritable Class ThisAddIn
         Dim ActiveRun As Boolean = True
         Do While ActiveRun
             Try
-                Dim Slides(Globals.ThisAddIn.Application.ActivePresentation.Slides.Count) As Object
-                Dim SlidesAttributes(Globals.ThisAddIn.Application.ActivePresentation.Slides.Count) As Object
                 Dim sDate As String
 
                 ' Both flags are cleared before each pass. ProcessSlide and the Else branch below
@@ -558,14 +554,14 @@ Partial Public NotInheritable Class ThisAddIn
 
     Private Sub ResetTimer()
         On Error Resume Next
-        Dim iMinutesNextMinute As Double
+        Dim iSecondsToNextMinute As Double
         ' Seconds run 0 to 59, so this gives 1 to 60 seconds until the next full minute. At
         ' 12:00:45 the interval becomes 15000 ms, so ticks line up with minute boundaries.
-        iMinutesNextMinute = 60 - DatePart(DateInterval.Second, Now)
-        If iMinutesNextMinute = 0 Then
+        iSecondsToNextMinute = 60 - DatePart(DateInterval.Second, Now)
+        If iSecondsToNextMinute = 0 Then
             tmrRun.Interval = 1000 * 60
         Else
-            tmrRun.Interval = 1000 * iMinutesNextMinute
+            tmrRun.Interval = 1000 * iSecondsToNextMinute
         End If
 
         tmrRun.Start()
@@ -587,10 +583,6 @@ Partial Public NotInheritable Class ThisAddIn
                     ' A tick that lands again within the same minute does nothing, so each minute
                     ' is processed at most once.
                     If Now.Minute <> LastMinute Then
-                        If Not NotFirstTime Then
-                            Dim Slides(Globals.ThisAddIn.Application.ActivePresentation.Slides.Count) As Object
-                            Dim SlidesAttributes(Globals.ThisAddIn.Application.ActivePresentation.Slides.Count) As Object
-                        End If
                         LastMinute = Now.Minute
                         PPLibPlanPoint.OneVisible = False
                         PPLibPlanPoint.NewVisible = False
@@ -651,7 +643,6 @@ Partial Public NotInheritable Class ThisAddIn
                     End If
                 End Try
             Loop
-            NotFirstTime = True
         Catch ex As Exception
             PPLib.Logging.LogMessageToFile("Timer error: " + ex.Message)
         Finally
