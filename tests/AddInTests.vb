@@ -8,7 +8,7 @@ Imports Xunit
 Public Class AddInTests
 
     <Fact>
-    Public Sub J1_LoadDisablesTimingAndShowIconAndUpperCasesTheTabOnVersion15()
+    Public Sub LoadDisablesTimingAndShowIconAndUpperCasesTheTabOnVersion15()
         Start("15.0")
         Assert.Equal("PLANPOINT", Example.Program.Ribbon.Tabs(0).Label)
         Assert.False(Control(Of RibbonButton)("ButtonTimings").Enabled)
@@ -18,7 +18,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J2_NewOpenAndCloseSetTheRibbonControls()
+    Public Sub NewOpenAndCloseSetTheRibbonControls()
         Start()
         Dim timing = Control(Of RibbonButton)("ButtonTimings")
         Dim showIcon = Control(Of RibbonToggleButton)("ToggleButtonShowIcon")
@@ -40,7 +40,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J5_ShowIconPutsOneIconOnEachScheduledSlideAndHidesThem()
+    Public Sub ShowIconPutsOneIconOnEachScheduledSlideAndHidesThem()
         Start()
         Dim pres = App.NewPresentation(3)
         pres.Slides(1).Tags.Add("PlanPoint", Visible)
@@ -59,7 +59,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J6_ShowHidesBySchedulesAndRestoresFlagsAndSavedAtTheEnd()
+    Public Sub ShowHidesBySchedulesAndRestoresFlagsAndSavedAtTheEnd()
         Start()
         Dim pres = App.NewPresentation(5)
         pres.Slides(1).Tags.Add("PlanPoint", Past)
@@ -78,7 +78,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J6_ShowWithEverySlideHiddenIsEnded()
+    Public Sub ShowWithEverySlideHiddenIsEnded()
         Start()
         Dim pres = App.NewPresentation(2)
         pres.Slides(1).Tags.Add("PlanPoint", Past)
@@ -103,7 +103,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J6_TimerAdvancesOnANewlyVisibleSlideAndJumpsToAHighPriorityOne()
+    Public Sub TimerAdvancesOnANewlyVisibleSlideAndJumpsToAHighPriorityOne()
         Start()
         Dim pres = App.NewPresentation(4)
         pres.Slides(2).Tags.Add("PlanPoint", Past)
@@ -125,7 +125,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J7_J8_J9_WebsiteHelpAndUpdateOpenTheirPages()
+    Public Sub WebsiteHelpAndUpdateOpenTheirPages()
         Dim browser As New Browser
         Start()
         Click("ButtonWebsite")
@@ -138,7 +138,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J10_AboutShowsNameVersionAndCopyright()
+    Public Sub AboutShowsNameVersionAndCopyright()
         Start()
         Dim seen As New List(Of String)
         Using New User(Dismiss(seen))
@@ -151,7 +151,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J11_AfterTheDialogWasUsedSomeUnloadsOpenTheCompanySite()
+    Public Sub AfterTheDialogWasUsedSomeUnloadsOpenTheCompanySite()
         Dim browser As New Browser
         Dim addIn = Start()
         GARVETIX.FuncUsed = False
@@ -172,7 +172,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub J12_StartLogsItsStartAndTheHostVersion()
+    Public Sub StartLogsItsStartAndTheHostVersion()
         Dim log As New Log
         Start("16.0")
         Dim written = log.Written()

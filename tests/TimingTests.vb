@@ -16,7 +16,7 @@ Public Class TimingTests
     End Function
 
     <Fact>
-    Public Sub J3_SelectionMakesTheSelectedSlidesTheTargets()
+    Public Sub SelectionMakesTheSelectedSlidesTheTargets()
         Dim addIn = Start()
         Dim pres = App.NewPresentation(4)
         pres.Slides(2).Tags.Add("PlanPoint", Past)
@@ -31,7 +31,7 @@ Public Class TimingTests
     End Sub
 
     <Fact>
-    Public Sub J4_OkReplacesTheScheduleDisabledClearsItAndCancelChangesNothing()
+    Public Sub OkReplacesTheScheduleDisabledClearsItAndCancelChangesNothing()
         Dim addIn = Start()
         Dim pres = App.NewPresentation(2)
         App.SelectSlides(1)
