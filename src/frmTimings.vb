@@ -292,7 +292,7 @@ Public Class frmTimings
 		chkOnlyOnFriday.CheckState = CheckState.Checked
 		chkOnlyOnSaturday.CheckState = CheckState.Checked
 		chkOnlyOnSunday.CheckState = CheckState.Checked
-		Dim tmpTimeStart As Date = CDate("#12:00:00 AM#")
+		Dim tmpTimeStart As Date = #12:00:00 AM#
 		chkStartExactly.Text = Replace("Start exactly at xxxx otherwise skip slide", "xxxx", tmpTimeStart.ToString("t"))
 		Me.Text = "Settings"
 		Me.Left = (Globals.ThisAddIn.Application.Left + (Globals.ThisAddIn.Application.Width / 2))
